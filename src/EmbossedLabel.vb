@@ -1,0 +1,73 @@
+Imports System.ComponentModel
+Imports System.Web.UI
+Imports System.Web.UI.WebControls
+Imports System.Web.UI.Design
+''' <summary>
+''' ParseChildren is False, so nested markup becomes child controls and forms the visible
+''' content.
+''' </summary>
+<ParseChildren(False), _
+Designer(GetType(EmbossedLabelDesigner))> _
+Public Class CCEmboss
+    Inherits WebControl
+    Dim mEnabled As Boolean
+    Dim mBias As Single
+
+
+    <Browsable(True), _
+        Category("Embossed Label"), _
+         Description("Enable or display the embossed effect.")> _
+    Public Property EmbossEnabled() As Boolean
+        Get
+            EnsureChildControls()
+            Return mEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            EnsureChildControls()
+            mEnabled = value
+        End Set
+    End Property
+
+    <Category("Embossed Label"), _
+    Description("Set the bias for the embossed effect."), _
+     Browsable(True)> _
+    Public Property Bias() As Single
+        Get
+            EnsureChildControls()
+            Return mBias
+        End Get
+        Set(ByVal value As Single)
+            EnsureChildControls()
+            mBias = value
+        End Set
+    End Property
+    ''' <summary>
+    ''' Bias comes from Single.ToString and enabled from "True" or "False". The width is added
+    ''' inside the filter value in pixels, taken from Width.Value whatever its unit.
+    ''' </summary>
+    Protected Overrides Sub AddAttributesToRender(ByVal writer As System.Web.UI.HtmlTextWriter)
+        writer.AddStyleAttribute(HtmlTextWriterStyle.Filter, _
+        "progid:DXImageTransform.Microsoft.Emboss(bias=" + Bias.ToString() + ",enabled = " + _
+        EmbossEnabled.ToString() + ");width:" + Width.Value.ToString + "px")
+
+        MyBase.AddAttributesToRender(writer)
+    End Sub
+
+End Class
+Public Class EmbossedLabelDesigner
+    Inherits System.Web.UI.Design.ContainerControlDesigner
+
+    ''' <summary>
+    ''' This repeats the runtime string so the designer preview matches the page. Keep both in
+    ''' step.
+    ''' </summary>
+    Protected Overrides Sub AddDesignTimeCssAttributes(ByVal styleAttributes As System.Collections.IDictionary)
+        Dim dp As CCEmboss = CType(Me.Component, CCEmboss)
+        styleAttributes.Add("filter", _
+        "progid:DXImageTransform.Microsoft.Emboss(bias=" + dp.Bias.ToString() + ",enabled = " + _
+        dp.EmbossEnabled.ToString() + ");width:" + dp.Width.Value.ToString + "px")
+
+        MyBase.AddDesignTimeCssAttributes(styleAttributes)
+
+    End Sub
+End Class
