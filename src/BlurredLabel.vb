@@ -56,13 +56,12 @@ Public Class CCBlurredLabel
     End Property
     ''' <summary>
     ''' Add renders as "True" or "False". Strength and Direction are passed through unchecked.
-    ''' The width goes into the same style value in pixels, read from Width.Value whatever unit
-    ''' was set.
+    ''' The width, when set, goes into the same style value in the unit it was set in.
     ''' </summary>
     Protected Overrides Sub AddAttributesToRender(ByVal writer As System.Web.UI.HtmlTextWriter)
         writer.AddStyleAttribute(HtmlTextWriterStyle.Filter, _
         "blur(add=" + Add.ToString() + ",strength = " + Strength.ToString() + ",direction=" + _
-        Direction.ToString() + ");width:" + Width.Value.ToString + "px")
+        Direction.ToString() + ")" + If(Width.IsEmpty, "", ";width:" + Width.ToString(CultureInfo.InvariantCulture)))
 
         ' The base call adds the control's own id, class and style after the filter entry.
         MyBase.AddAttributesToRender(writer)
@@ -83,7 +82,7 @@ Public Class BlurredLabelDesigner
         styleAttributes.Add("filter", _
         "blur(add=" + dp.Add.ToString() _
         + ",strength = " + dp.Strength.ToString() + ",direction=" + _
-        dp.Direction.ToString() + ");width:" + dp.Width.Value.ToString + "px" _
+        dp.Direction.ToString() + ")" + If(dp.Width.IsEmpty, "", ";width:" + dp.Width.ToString(CultureInfo.InvariantCulture)) _
         )
         MyBase.AddDesignTimeCssAttributes(styleAttributes)
     End Sub

@@ -36,7 +36,7 @@ Public Class CCPageTransition_Iris
         Try
             sb = New StringBuilder()
             sb.Append("<meta http-equiv='Page-Exit' ")
-            sb.Append("content='progid:DXImageTransform.Microsoft.Iris(duration=" + TransitionDuration.ToString() + ")' />")
+            sb.Append("content='progid:DXImageTransform.Microsoft.Iris(duration=" + TransitionDuration.ToString(CultureInfo.InvariantCulture) + ")' />")
             writer.RenderBeginTag(HtmlTextWriterTag.Div)
             writer.Write(sb.ToString())
             writer.RenderEndTag()

@@ -85,7 +85,7 @@ Public Class CCDropShadow
         Dim strColor As String = CovertToHexColor(ShadowColor)
         writer.AddStyleAttribute(HtmlTextWriterStyle.Filter, _
         "dropShadow(color=#" + strColor + ",offX=" + ShadowOffset.ToString() + ",offY=" _
-        + ShadowOffset.ToString() + ");width:" + Width.Value.ToString + "px")
+        + ShadowOffset.ToString() + ")" + If(Width.IsEmpty, "", ";width:" + Width.ToString(CultureInfo.InvariantCulture)))
 
         MyBase.AddAttributesToRender(writer)
     End Sub
@@ -103,7 +103,7 @@ Public Class DropShadowLabelDesigner
         Dim strColor As String = CovertToHexColor(dp.ShadowColor)
         styleAttributes.Add("filter", _
         "dropShadow(color=#" + strColor + ",offX=" + dp.ShadowOffset.ToString() + ",offY=" _
-        + dp.ShadowOffset.ToString() + ");width:" + dp.Width.Value.ToString + "px" _
+        + dp.ShadowOffset.ToString() + ")" + If(dp.Width.IsEmpty, "", ";width:" + dp.Width.ToString(CultureInfo.InvariantCulture)) _
         )
 
 

@@ -42,13 +42,13 @@ Public Class CCEmboss
         End Set
     End Property
     ''' <summary>
-    ''' Bias comes from Single.ToString and enabled from "True" or "False". The width is added
-    ''' inside the filter value in pixels, taken from Width.Value whatever its unit.
+    ''' Bias is written with a point for decimals whatever the culture, and enabled as "True" or
+    ''' "False". The width, when set, is added inside the filter value in its own unit.
     ''' </summary>
     Protected Overrides Sub AddAttributesToRender(ByVal writer As System.Web.UI.HtmlTextWriter)
         writer.AddStyleAttribute(HtmlTextWriterStyle.Filter, _
-        "progid:DXImageTransform.Microsoft.Emboss(bias=" + Bias.ToString() + ",enabled = " + _
-        EmbossEnabled.ToString() + ");width:" + Width.Value.ToString + "px")
+        "progid:DXImageTransform.Microsoft.Emboss(bias=" + Bias.ToString(CultureInfo.InvariantCulture) + ",enabled = " + _
+        EmbossEnabled.ToString() + ")" + If(Width.IsEmpty, "", ";width:" + Width.ToString(CultureInfo.InvariantCulture)))
 
         MyBase.AddAttributesToRender(writer)
     End Sub
@@ -64,8 +64,8 @@ Public Class EmbossedLabelDesigner
     Protected Overrides Sub AddDesignTimeCssAttributes(ByVal styleAttributes As System.Collections.IDictionary)
         Dim dp As CCEmboss = CType(Me.Component, CCEmboss)
         styleAttributes.Add("filter", _
-        "progid:DXImageTransform.Microsoft.Emboss(bias=" + dp.Bias.ToString() + ",enabled = " + _
-        dp.EmbossEnabled.ToString() + ");width:" + dp.Width.Value.ToString + "px")
+        "progid:DXImageTransform.Microsoft.Emboss(bias=" + dp.Bias.ToString(CultureInfo.InvariantCulture) + ",enabled = " + _
+        dp.EmbossEnabled.ToString() + ")" + If(dp.Width.IsEmpty, "", ";width:" + dp.Width.ToString(CultureInfo.InvariantCulture)))
 
         MyBase.AddDesignTimeCssAttributes(styleAttributes)
 

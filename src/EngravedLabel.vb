@@ -39,13 +39,13 @@ Public Class CCEngrave
         End Set
     End Property
     ''' <summary>
-    ''' Bias is written by Single.ToString and enabled as "True" or "False". The pixel width is
-    ''' taken from Width.Value regardless of the unit it was set in.
+    ''' Bias is written with a point for decimals whatever the culture, and enabled as "True" or
+    ''' "False". The width, when set, is written in the unit it was set in.
     ''' </summary>
     Protected Overrides Sub AddAttributesToRender(ByVal writer As System.Web.UI.HtmlTextWriter)
         writer.AddStyleAttribute(HtmlTextWriterStyle.Filter, _
-        "progid:DXImageTransform.Microsoft.Engrave(bias=" + Bias.ToString() + ",enabled = " + _
-        EngraveEnabled.ToString() + ");width:" + Width.Value.ToString + "px")
+        "progid:DXImageTransform.Microsoft.Engrave(bias=" + Bias.ToString(CultureInfo.InvariantCulture) + ",enabled = " + _
+        EngraveEnabled.ToString() + ")" + If(Width.IsEmpty, "", ";width:" + Width.ToString(CultureInfo.InvariantCulture)))
 
         MyBase.AddAttributesToRender(writer)
     End Sub
@@ -61,8 +61,8 @@ Public Class EngravedLabelDesigner
     Protected Overrides Sub AddDesignTimeCssAttributes(ByVal styleAttributes As System.Collections.IDictionary)
         Dim dp As CCEngrave = CType(Me.Component, CCEngrave)
         styleAttributes.Add("filter", _
-        "progid:DXImageTransform.Microsoft.Engrave(bias=" + dp.Bias.ToString() + ",enabled = " + _
-        dp.EngraveEnabled.ToString() + ");width:" + dp.Width.Value.ToString + "px")
+        "progid:DXImageTransform.Microsoft.Engrave(bias=" + dp.Bias.ToString(CultureInfo.InvariantCulture) + ",enabled = " + _
+        dp.EngraveEnabled.ToString() + ")" + If(dp.Width.IsEmpty, "", ";width:" + dp.Width.ToString(CultureInfo.InvariantCulture)))
 
         MyBase.AddDesignTimeCssAttributes(styleAttributes)
     End Sub

@@ -75,13 +75,13 @@ Public Class CCGlowingText
         End Set
     End Property
     ''' <summary>
-    ''' Strength is not range checked. The width is added inside the same style value in pixels,
-    ''' from Width.Value.
+    ''' Strength is not range checked. The width, when set, is added inside the same style value
+    ''' in its own unit.
     ''' </summary>
     Protected Overrides Sub AddAttributesToRender(ByVal writer As System.Web.UI.HtmlTextWriter)
         Dim strColor As String = CovertToHexColor(GlowColor)
         writer.AddStyleAttribute(HtmlTextWriterStyle.Filter, _
-        "glow(color=#" + strColor + ",strength=" + Strength.ToString() + ");width:" + Width.Value.ToString + "px")
+        "glow(color=#" + strColor + ",strength=" + Strength.ToString() + ")" + If(Width.IsEmpty, "", ";width:" + Width.ToString(CultureInfo.InvariantCulture)))
 
         MyBase.AddAttributesToRender(writer)
     End Sub
@@ -98,7 +98,7 @@ Public Class GlowingLabelDesigner
         Dim dp As CCGlowingText = CType(Me.Component, CCGlowingText)
         Dim strColor As String = CovertToHexColor(dp.GlowColor)
         styleAttributes.Add("filter", _
-        "glow(color=#" + strColor + ",strength=" + dp.Strength.ToString() + ");width:" + dp.Width.Value.ToString + "px")
+        "glow(color=#" + strColor + ",strength=" + dp.Strength.ToString() + ")" + If(dp.Width.IsEmpty, "", ";width:" + dp.Width.ToString(CultureInfo.InvariantCulture)))
 
         MyBase.AddDesignTimeCssAttributes(styleAttributes)
     End Sub

@@ -110,7 +110,7 @@ Public Class CCGradient
         writer.AddStyleAttribute(HtmlTextWriterStyle.Filter, _
         "progid:DXImageTransform.Microsoft.Gradient(GradientType=" & _
         Direction & ",enabled=" + GradientEnabled.ToString() + ",StartColorStr=#" _
-        + strStart + ",EndColorStr=#" + strEnd + ");width:" + Width.Value.ToString + "px")
+        + strStart + ",EndColorStr=#" + strEnd + ")" + If(Width.IsEmpty, "", ";width:" + Width.ToString(CultureInfo.InvariantCulture)))
 
         MyBase.AddAttributesToRender(writer)
 
@@ -137,7 +137,7 @@ Public Class GradientDesigner
         End If
         styleAttributes.Add("filter", _
         "progid:DXImageTransform.Microsoft.Gradient(GradientType=" + Direction.ToString + ",enabled=" + dp.GradientEnabled.ToString + ",StartColorStr=#" _
-        + strStart + ",EndColorStr=#" + strEnd + ");width:" + dp.Width.Value.ToString + "px")
+        + strStart + ",EndColorStr=#" + strEnd + ")" + If(dp.Width.IsEmpty, "", ";width:" + dp.Width.ToString(CultureInfo.InvariantCulture)))
 
 
         MyBase.AddDesignTimeCssAttributes(styleAttributes)

@@ -1,13 +1,26 @@
 Public Class ControlTests
 
     ''' <summary>
+    ''' Runs the action on a server whose culture writes decimals with a comma.
+    ''' </summary>
+    Private Shared Sub WithCommaDecimals(ByVal action As Action)
+        Dim culture As CultureInfo = CultureInfo.CurrentCulture
+        CultureInfo.CurrentCulture = New CultureInfo("de-DE")
+        Try
+            action()
+        Finally
+            CultureInfo.CurrentCulture = culture
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Puts a child control between the tags, as the page parser does with ParseChildren(False),
-    ''' and renders the control as a page would.
+    ''' and renders the control as a page would, with comma decimals.
     ''' </summary>
     Private Shared Function Render(ByVal control As WebControl) As String
         control.Controls.Add(New LiteralControl("Hello"))
         Dim sw As New StringWriter()
-        control.RenderControl(New HtmlTextWriter(sw))
+        WithCommaDecimals(Sub() control.RenderControl(New HtmlTextWriter(sw)))
         Return sw.ToString()
     End Function
 
@@ -69,29 +82,31 @@ Public Class ControlTests
         c.GradientEnabled = True
         c.StartColor = Color.FromArgb(255, 16, 0)
         c.EndColor = Color.FromArgb(16, 32, 48)
+        c.Width = Unit.Percentage(50.5)
         Dim inner As New Panel()
         inner.Controls.Add(New LiteralControl("Inside"))
         c.Controls.Add(inner)
         Dim html As String = Render(c)
-        Assert.Contains(",enabled=True,StartColorStr=#FF1000,EndColorStr=#102030)", html)
+        Assert.Contains(",enabled=True,StartColorStr=#FF1000,EndColorStr=#102030);width:50.5%", html)
         Assert.Matches("<div>\s*Inside\s*</div>Hello</span>", html)
+        Assert.DoesNotContain("width:", Render(New CCGradient()))
     End Sub
 
     <Fact>
     Public Sub IrisWritesPageExitMetaAtTwentyPixels()
         Dim iris As New CCPageTransition_Iris()
         iris.Width = Unit.Pixel(300)
-        iris.TransitionDuration = 2
+        iris.TransitionDuration = 1.5
         Dim page As New Page()
         page.Controls.Add(iris)
         Dim sw As New StringWriter()
         Dim context As New HttpContext(New HttpRequest("Default.aspx", "http://localhost/Default.aspx", ""), New HttpResponse(sw))
-        page.ProcessRequest(context)
+        WithCommaDecimals(Sub() page.ProcessRequest(context))
         context.Response.Flush()
         Dim html As String = sw.ToString()
         Assert.Contains("width:20px;", html)
         Assert.Contains("height:20px;", html)
-        Assert.Contains("<meta http-equiv='Page-Exit' content='progid:DXImageTransform.Microsoft.Iris(duration=2)' />", html)
+        Assert.Contains("<meta http-equiv='Page-Exit' content='progid:DXImageTransform.Microsoft.Iris(duration=1.5)' />", html)
     End Sub
 
     <Fact>
