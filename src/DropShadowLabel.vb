@@ -22,7 +22,7 @@ Public Class CCDropShadow
     ''' B=255 gives 128*256+255 = 33023, which is Hex "80FF", padded to "0080FF". The largest
     ''' value is FFFFFF, so the Integer cannot overflow.
     ''' </summary>
-    Private Function CovertToHexColor(ByVal clr As System.Drawing.Color) As String
+    Private Function ConvertToHexColor(ByVal clr As System.Drawing.Color) As String
         Dim r As Integer
         Dim g As Integer
         Dim b As Integer
@@ -82,7 +82,7 @@ Public Class CCDropShadow
     ''' on both axes.
     ''' </summary>
     Protected Overrides Sub AddAttributesToRender(ByVal writer As System.Web.UI.HtmlTextWriter)
-        Dim strColor As String = CovertToHexColor(ShadowColor)
+        Dim strColor As String = ConvertToHexColor(ShadowColor)
         writer.AddStyleAttribute(HtmlTextWriterStyle.Filter, _
         "dropShadow(color=#" + strColor + ",offX=" + ShadowOffset.ToString() + ",offY=" _
         + ShadowOffset.ToString() + ")" + If(Width.IsEmpty, "", ";width:" + Width.ToString(CultureInfo.InvariantCulture)))
@@ -100,7 +100,7 @@ Public Class DropShadowLabelDesigner
     ''' </summary>
     Protected Overrides Sub AddDesignTimeCssAttributes(ByVal styleAttributes As System.Collections.IDictionary)
         Dim dp As CCDropShadow = CType(Me.Component, CCDropShadow)
-        Dim strColor As String = CovertToHexColor(dp.ShadowColor)
+        Dim strColor As String = ConvertToHexColor(dp.ShadowColor)
         styleAttributes.Add("filter", _
         "dropShadow(color=#" + strColor + ",offX=" + dp.ShadowOffset.ToString() + ",offY=" _
         + dp.ShadowOffset.ToString() + ")" + If(dp.Width.IsEmpty, "", ";width:" + dp.Width.ToString(CultureInfo.InvariantCulture)) _
@@ -114,7 +114,7 @@ Public Class DropShadowLabelDesigner
     ''' This copy of the conversion exists because the control's own is Private. Keep the two
     ''' identical or preview and page colours will differ.
     ''' </summary>
-    Private Function CovertToHexColor(ByVal clr As System.Drawing.Color) As String
+    Private Function ConvertToHexColor(ByVal clr As System.Drawing.Color) As String
         Dim r As Integer
         Dim g As Integer
         Dim b As Integer

@@ -19,7 +19,7 @@ Public Class CCGlowingText
     ''' Builds a six-digit hex colour, red highest, with alpha dropped. Example: R=255, G=16,
     ''' B=0 gives 16715776, which is "FF1000". R=0, G=0, B=10 gives Hex "A", padded to "00000A".
     ''' </summary>
-    Private Function CovertToHexColor(ByVal clr As System.Drawing.Color) As String
+    Private Function ConvertToHexColor(ByVal clr As System.Drawing.Color) As String
         Dim r As Integer
         Dim g As Integer
         Dim b As Integer
@@ -79,7 +79,7 @@ Public Class CCGlowingText
     ''' in its own unit.
     ''' </summary>
     Protected Overrides Sub AddAttributesToRender(ByVal writer As System.Web.UI.HtmlTextWriter)
-        Dim strColor As String = CovertToHexColor(GlowColor)
+        Dim strColor As String = ConvertToHexColor(GlowColor)
         writer.AddStyleAttribute(HtmlTextWriterStyle.Filter, _
         "glow(color=#" + strColor + ",strength=" + Strength.ToString() + ")" + If(Width.IsEmpty, "", ";width:" + Width.ToString(CultureInfo.InvariantCulture)))
 
@@ -96,7 +96,7 @@ Public Class GlowingLabelDesigner
     ''' </summary>
     Protected Overrides Sub AddDesignTimeCssAttributes(ByVal styleAttributes As System.Collections.IDictionary)
         Dim dp As CCGlowingText = CType(Me.Component, CCGlowingText)
-        Dim strColor As String = CovertToHexColor(dp.GlowColor)
+        Dim strColor As String = ConvertToHexColor(dp.GlowColor)
         styleAttributes.Add("filter", _
         "glow(color=#" + strColor + ",strength=" + dp.Strength.ToString() + ")" + If(dp.Width.IsEmpty, "", ";width:" + dp.Width.ToString(CultureInfo.InvariantCulture)))
 
@@ -107,7 +107,7 @@ Public Class GlowingLabelDesigner
     ''' Private duplicate of the control's conversion, which this class cannot reach. Both must
     ''' produce the same digits.
     ''' </summary>
-    Private Function CovertToHexColor(ByVal clr As System.Drawing.Color) As String
+    Private Function ConvertToHexColor(ByVal clr As System.Drawing.Color) As String
         Dim r As Integer
         Dim g As Integer
         Dim b As Integer

@@ -26,7 +26,7 @@ Public Class CCGradient
     ''' 16*65536+32*256+48 = 1056816, which is "102030". Values below 100000 hex get leading
     ''' zeros.
     ''' </summary>
-    Private Function CovertToHexColor(ByVal clr As System.Drawing.Color) As String
+    Private Function ConvertToHexColor(ByVal clr As System.Drawing.Color) As String
         Dim r As Integer
         Dim g As Integer
         Dim b As Integer
@@ -95,8 +95,8 @@ Public Class CCGradient
         End Set
     End Property
     Protected Overrides Sub AddAttributesToRender(ByVal writer As System.Web.UI.HtmlTextWriter)
-        Dim strStart As String = CovertToHexColor(StartColor)
-        Dim strEnd As String = CovertToHexColor(EndColor)
+        Dim strStart As String = ConvertToHexColor(StartColor)
+        Dim strEnd As String = ConvertToHexColor(EndColor)
         Dim Direction As Integer = 0
         ' Horizontal emits 0, and Vertical or any other value emits 1, the reverse of the enum
         ' numbers. The designer uses the same mapping, so change both together.
@@ -126,8 +126,8 @@ Public Class GradientDesigner
     ''' </summary>
     Protected Overrides Sub AddDesignTimeCssAttributes(ByVal styleAttributes As System.Collections.IDictionary)
         Dim dp As CCGradient = CType(Me.Component, CCGradient)
-        Dim strStart As String = CovertToHexColor(dp.StartColor)
-        Dim strEnd As String = CovertToHexColor(dp.EndColor)
+        Dim strStart As String = ConvertToHexColor(dp.StartColor)
+        Dim strEnd As String = ConvertToHexColor(dp.EndColor)
 
         Dim Direction As Integer = 0
         If dp.GradientType = CCGradient.Orientation.Horizontal Then
@@ -147,7 +147,7 @@ Public Class GradientDesigner
     ''' Private copy of the control's conversion. It must stay identical so preview and page
     ''' colours agree.
     ''' </summary>
-    Private Function CovertToHexColor(ByVal clr As System.Drawing.Color) As String
+    Private Function ConvertToHexColor(ByVal clr As System.Drawing.Color) As String
         Dim r As Integer
         Dim g As Integer
         Dim b As Integer
