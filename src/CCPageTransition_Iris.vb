@@ -10,7 +10,7 @@ Public Class CCPageTransition_Iris
     ''' This runs at Init, after attributes declared in markup are applied, so every instance
     ''' ends up 20 by 20 pixels.
     ''' </summary>
-    Private Sub CCPageTransitition_Iris_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
+    Private Sub CCPageTransition_Iris_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
         Width = 20
         Height = 20
     End Sub
